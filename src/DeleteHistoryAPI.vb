@@ -3,41 +3,40 @@ Imports System.Runtime.InteropServices
 Public Class DeleteHistoryAPI
 #Region "API Call"
     ''' <summary>
-    ''' The offsets assume 4-byte pointers, so this layout only lines up in a 32-bit process. The
-    ''' fields fill exactly 80 bytes.
+    ''' Laid out in order with natural alignment, so the pointers take the running process's size
+    ''' and it lines up in a 32-bit and a 64-bit process alike.
     ''' </summary>
-    <StructLayout(LayoutKind.Explicit, Size:=80)> _
+    <StructLayout(LayoutKind.Sequential)> _
     Public Structure INTERNET_CACHE_ENTRY_INFOA
-        <FieldOffset(0)> Public dwStructSize As Int32 ' version, to be safe
-        <FieldOffset(4)> Public lpszSourceUrlName As IntPtr ' pointer to URL name string
-        <FieldOffset(8)> Public lpszLocalFileName As IntPtr ' pointer to local file name string
-        <FieldOffset(12)> Public CacheEntryType As Int32 ' TYPE OF ENTRY
-        <FieldOffset(16)> Public dwUseCount As Int32 ' current users of this file
-        <FieldOffset(20)> Public dwHitRate As Int32 ' num of times hit by Find*() APIs
+        Public dwStructSize As Int32 ' version, to be safe
+        Public lpszSourceUrlName As IntPtr ' pointer to URL name string
+        Public lpszLocalFileName As IntPtr ' pointer to local file name string
+        Public CacheEntryType As Int32 ' TYPE OF ENTRY
+        Public dwUseCount As Int32 ' current users of this file
+        Public dwHitRate As Int32 ' num of times hit by Find*() APIs
         ''' <summary>
         ''' The size is split into two 32-bit halves. The full size is dwSizeHigh * 2^32 +
         ''' dwSizeLow.
         ''' </summary>
-        <FieldOffset(24)> Public dwSizeLow As Int32 ' file size low
-        <FieldOffset(28)> Public dwSizeHigh As Int32 ' file size high
+        Public dwSizeLow As Int32 ' file size low
+        Public dwSizeHigh As Int32 ' file size high
         ''' <summary>
         ''' Each FILETIME takes 8 bytes and counts 100-nanosecond ticks since 1601. The next three
         ''' times follow back to back, so their offsets step by 8.
         ''' </summary>
-        <FieldOffset(32)> Public LastModifiedTime As System.Runtime.InteropServices.ComTypes.FILETIME ' last modified time of file on internet
-        <FieldOffset(40)> Public ExpireTime As System.Runtime.InteropServices.ComTypes.FILETIME ' when file will no longer be fresh
-        <FieldOffset(48)> Public LastAccessTime As System.Runtime.InteropServices.ComTypes.FILETIME ' last time the file was referenced
-        <FieldOffset(56)> Public LastSyncTime As System.Runtime.InteropServices.ComTypes.FILETIME ' last check for updated file
-        <FieldOffset(64)> Public lpHeaderInfo As IntPtr ' HTTP request/response info
-        <FieldOffset(68)> Public dwHeaderInfoSize As Int32 '// sizeof above
+        Public LastModifiedTime As System.Runtime.InteropServices.ComTypes.FILETIME ' last modified time of file on internet
+        Public ExpireTime As System.Runtime.InteropServices.ComTypes.FILETIME ' when file will no longer be fresh
+        Public LastAccessTime As System.Runtime.InteropServices.ComTypes.FILETIME ' last time the file was referenced
+        Public LastSyncTime As System.Runtime.InteropServices.ComTypes.FILETIME ' last check for updated file
+        Public lpHeaderInfo As IntPtr ' HTTP request/response info
+        Public dwHeaderInfoSize As Int32 '// sizeof above
 
-        <FieldOffset(72)> Public lpszFileExtension As IntPtr
-        <FieldOffset(76)> Public dwReserved As Int32 ' <-- [MSDN] This field must be set to zero. Setting it to nonzero can cause failures in Find_Next_Url_Cache_Entry_A
+        Public lpszFileExtension As IntPtr
         ''' <summary>
-        ''' This shares offset 76 with dwReserved, so they are one field read two ways. Writing
-        ''' either one changes the other.
+        ''' In the native struct dwReserved and dwExemptDelta are one field (a union), read here as
+        ''' dwReserved.
         ''' </summary>
-        <FieldOffset(76)> Public dwExemptDelta As Int32
+        Public dwReserved As Int32 ' <-- [MSDN] This field must be set to zero. Setting it to nonzero can cause failures in Find_Next_Url_Cache_Entry_A
     End Structure
 
     ''' <summary>

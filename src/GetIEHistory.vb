@@ -31,7 +31,7 @@ Module GetIEHistory
         End If
         'first step - get the length of the buffer for entry info
         hentry = DeleteHistoryAPI.FindFirstUrlCacheEntry(1, IntPtr.Zero, ret)
-        If ((Not hentry.Equals(IntPtr.Zero) _
+        If ((hentry.Equals(IntPtr.Zero) _
             And (Marshal.GetLastWin32Error() = 259))) Then
             Return
         End If

@@ -83,6 +83,7 @@ Public Class frmCleaner
         Dim i As Short
         ' Counts ticked entries below each category and clears old Result text. Only child nodes
         ' are counted, never the category roots.
+        checkedCounts = 0
         For i = 0 To TreeList1.Nodes.Count - 1
             CheckedChildNodes(TreeList1.Nodes.Item(i)) '选择子节点
 
@@ -92,7 +93,7 @@ Public Class frmCleaner
             MessageBox.Show("Please check a entry at least!", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         Else
-            checkedCounts = 0
+            iProgress = 0
             Dim ir As DialogResult = MessageBox.Show("Are you sure to remove checked entries?", "Confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If ir <> DialogResult.Yes Then
                 Exit Sub
