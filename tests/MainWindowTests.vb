@@ -3,9 +3,11 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub EachScreenOpensInsideTheMainWindow()
-        Assert.Equal(Path.Combine(Home, "Desktop"), Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+        ' With no URL cache at all, IE History opens with an empty list.
+        IO.File.Delete(Path.Combine(Home, ".wininet", "urlcache.txt"))
         Assert.IsType(Of frmCleaner)(Open(Main.btnCleaner))
-        Assert.IsType(Of frmHistory)(Open(Main.btnHistory))
+        Assert.Empty(CType(Open(Main.btnHistory), frmHistory).livHistory.Items)
+        Assert.Equal("Visited URLs Total: 0", Main.BIStatus.Text)
         Assert.IsType(Of frmIndexDat)(Open(Main.btnIndexDat))
         Dim screen As Form = Open(Main.btnTypedURLs)
         Assert.IsType(Of frmTypedURLs)(screen)
