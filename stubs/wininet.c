@@ -202,17 +202,16 @@ void *FindFirstUrlCacheEntryA(const char *pattern, INTERNET_CACHE_ENTRY_INFOA *i
     return fd;
 }
 
+/* TRUE, with the reason in errno, when the enumeration has no handle or nothing more. */
+static BOOL ended(const finder *fd)
+{
+    errno = !fd ? ERROR_INVALID_HANDLE : fd->pos >= fd->count ? ERROR_NO_MORE_ITEMS : 0;
+    return errno != 0;
+}
+
 BOOL FindNextUrlCacheEntryA(finder *fd, INTERNET_CACHE_ENTRY_INFOA *info, DWORD *size)
 {
-    if (!fd) {
-        errno = ERROR_INVALID_HANDLE;
-        return 0;
-    }
-    if (fd->pos >= fd->count) {
-        errno = ERROR_NO_MORE_ITEMS;
-        return 0;
-    }
-    if (!fill(&fd->entries[fd->pos], info, size))
+    if (ended(fd) || !fill(&fd->entries[fd->pos], info, size))
         return 0;
     fd->pos++;
     return 1;
@@ -265,16 +264,9 @@ void *FindFirstUrlCacheGroup(DWORD flags, DWORD filter, void *condition, DWORD c
 
 BOOL FindNextUrlCacheGroup(finder *fd, GROUPID *groupId, void *reserved)
 {
-    if (!fd) {
-        errno = ERROR_INVALID_HANDLE;
+    if (ended(fd))
         return 0;
-    }
-    if (fd->pos >= fd->count) {
-        errno = ERROR_NO_MORE_ITEMS;
-        return 0;
-    }
     *groupId = fd->groups[fd->pos++];
-    errno = 0;
     return 1;
 }
 
