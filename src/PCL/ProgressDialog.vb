@@ -43,7 +43,7 @@ Namespace Global.PCL
         End Sub
 
         Public Function UpdateProgress(ByVal completed As Decimal, ByVal total As Decimal, ByVal current As String) As Boolean
-            If Not cancelled AndAlso Not IsDisposed Then
+            If Not cancelled Then
                 lblCurrent.Text = current
                 pbProgress.Maximum = CInt(total)
                 pbProgress.Value = CInt(Math.Min(completed, total))
