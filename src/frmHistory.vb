@@ -134,7 +134,7 @@ Public Class frmHistory
                 ' Suppresses repainting while rows are removed one by one. The inner Try catches
                 ' every failure, so EndUpdate is always reached.
                 livHistory.BeginUpdate()
-                For Each oLVI In livHistory.Items
+                For Each oLVI In New ArrayList(livHistory.Items)
                     Try
                         Dim locUrl As String = oLVI.Tag
                         DeleteUrlCacheEntry(locUrl)
@@ -148,7 +148,7 @@ Public Class frmHistory
                 proListView(livHistory.Items.Count, livHistory.SelectedItems.Count)
             ElseIf SelectTabName = "TICookie" Then
                 livCookie.BeginUpdate()
-                For Each oLVI In livCookie.Items
+                For Each oLVI In New ArrayList(livCookie.Items)
                     Try
                         Dim locUrl As String = oLVI.Tag
                         DeleteUrlCacheEntry(locUrl)
@@ -161,7 +161,7 @@ Public Class frmHistory
                 proListView(livCookie.Items.Count, livCookie.SelectedItems.Count)
             ElseIf SelectTabName = "TITemp" Then
                 livTemp.BeginUpdate()
-                For Each oLVI In livTemp.Items
+                For Each oLVI In New ArrayList(livTemp.Items)
                     Try
                         Dim locUrl As String = oLVI.Tag
                         DeleteUrlCacheEntry(locUrl)

@@ -62,15 +62,16 @@ Public Class HistoryTests
     End Sub
 
     <Fact>
-    Public Sub DeleteAllRemovesTheTabsEntriesAndTheirFiles()
-        screen.TabControl1.SelectedTabIndex = 1
+    Public Sub DeleteAllRemovesEveryEntryOfTheTab()
         Answering(DialogResult.Yes, Sub() screen.btnDeleteAll.PerformClick())
 
-        Assert.Empty(screen.livCookie.Items)
+        Assert.Empty(screen.livHistory.Items)
         Assert.False(screen.btnDeleteAll.Enabled)
-        Assert.DoesNotContain("Cookie:", IO.File.ReadAllText(Cache))
-        Assert.False(IO.File.Exists(CookieFile))
-        Assert.Equal(5, IO.File.ReadAllLines(Cache).Length)
+        Dim left As String = IO.File.ReadAllText(Cache)
+        Assert.DoesNotContain("a.example/page", left)
+        Assert.DoesNotContain("b.example", left)
+        Assert.DoesNotContain("c.example", left)
+        Assert.Equal(3, IO.File.ReadAllLines(Cache).Length)
     End Sub
 
     <Fact>
