@@ -251,8 +251,7 @@ void *FindFirstUrlCacheGroup(DWORD flags, DWORD filter, void *condition, DWORD c
     }
     free_entries(all, n);
     if (!fd->count) {
-        free(fd->groups);
-        free(fd);
+        free_finder(fd);
         errno = ERROR_NO_MORE_ITEMS;
         return NULL;
     }
