@@ -70,7 +70,10 @@ ByVal lpFirstCacheEntryInfo As IntPtr, ByRef lpdwFirstCacheEntryInfoBufferSize A
     ''' The argument is a pointer to an ANSI string, to match the A entry point.
     ''' </summary>
     <DllImport("wininet.dll", CharSet:=CharSet.Auto, SetLastError:=True, EntryPoint:="DeleteUrlCacheEntryA", CallingConvention:=CallingConvention.StdCall)> _
-    Public Shared Function DeleteUrlCacheEntry(ByVal lpszUrlName As IntPtr) As Int64
+    Public Shared Function DeleteUrlCacheEntry(ByVal lpszUrlName As IntPtr) As Boolean
+    End Function
+    <DllImport("wininet.dll", CharSet:=CharSet.Auto, SetLastError:=True, EntryPoint:="FindCloseUrlCache", CallingConvention:=CallingConvention.StdCall)> _
+    Public Shared Function FindCloseUrlCache(ByVal hEnumHandle As IntPtr) As Boolean
     End Function
 #End Region
 End Class

@@ -3,7 +3,7 @@ Module GetIEHistory
     ''' <summary>
     ''' Declare passes String as ANSI by default, which matches DeleteUrlCacheEntryA.
     ''' </summary>
-    Declare Function DeleteUrlCacheEntry Lib "wininet" Alias "DeleteUrlCacheEntryA" (ByVal lpszUrlName As String) As Long
+    Declare Function DeleteUrlCacheEntry Lib "wininet" Alias "DeleteUrlCacheEntryA" (ByVal lpszUrlName As String) As Boolean
 #Region "获取IE缓存"
     ''' <summary>
     ''' 获取IE Url缓存
@@ -29,6 +29,7 @@ Module GetIEHistory
         If ((Not hcache.Equals(IntPtr.Zero) And (Marshal.GetLastWin32Error() = 259))) Then
             Return
         End If
+        DeleteHistoryAPI.FindCloseUrlCache(hcache)
         'first step - get the length of the buffer for entry info
         hentry = DeleteHistoryAPI.FindFirstUrlCacheEntry(1, IntPtr.Zero, ret)
         If ((hentry.Equals(IntPtr.Zero) _
@@ -130,6 +131,7 @@ Module GetIEHistory
         Loop
         '释放内存
         Marshal.FreeHGlobal(buffer)
+        DeleteHistoryAPI.FindCloseUrlCache(hentry)
         ListViewName.EndUpdate()
     End Sub
 
@@ -155,8 +157,8 @@ Module GetIEHistory
         ' gives 2 hours and -1800 s.
         nHours = CLng(d / 3600) ' 取接口小时数
         d = d - (nHours * 3600) ' 时间转为秒
-        nDate = DateAdd("h", nHours - 4, "1/1/1601 0:00:00 AM") ' 定位小时*秒
-        FileTimeToDate = DateAdd("s", d, nDate) ' 定位秒
+        nDate = DateAdd("h", nHours, "1/1/1601 0:00:00 AM") ' 定位小时*秒
+        FileTimeToDate = DateAdd("s", d, nDate).ToLocalTime() ' 定位秒, UTC to local time
     End Function
 #End Region
 End Module

@@ -104,6 +104,7 @@ Public Class MyClsPrivacyProtector
             Do
                 DeleteHistoryAPI.DeleteUrlCacheGroup(groupId, 0, IntPtr.Zero)
             Loop While DeleteHistoryAPI.FindNextUrlCacheGroup(hGroup, groupId, IntPtr.Zero)
+            DeleteHistoryAPI.FindCloseUrlCache(hGroup)
         End If
 
         ' The first call only asks for the size of the first entry.
@@ -127,6 +128,7 @@ Public Class MyClsPrivacyProtector
             End If
         Loop
         Marshal.FreeHGlobal(buffer)
+        DeleteHistoryAPI.FindCloseUrlCache(hEntry)
     End Sub
 
     Private Sub DeleteKey(ByVal subKey As String)

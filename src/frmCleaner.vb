@@ -110,6 +110,7 @@ Public Class frmCleaner
             Dim j As Short
             For j = 0 To TreeList1.Nodes.Count - 1
                 CleanChildNodes(TreeList1.Nodes.Item(j))
+                If objPD.IsDisposed Then Exit Sub 'Cancelled: the other categories are not cleaned
             Next
             objPD.Dispose()
             ' Lets the form repaint after the dialog closes, before the final status is set.

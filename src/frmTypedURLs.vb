@@ -26,6 +26,7 @@ Public Class frmTypedURLs
                 lvi.Checked = True
                 livTypedURLs.Items.Add(lvi)
             Next
+            rgkey.Close()
         Catch
         End Try
 
@@ -94,6 +95,7 @@ Public Class frmTypedURLs
             ' Errors are swallowed, so a value that is already gone is skipped quietly.
             Dim rgkey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\TypedURLs", True)
             rgkey.DeleteValue(ValueName)
+            rgkey.Close()
         Catch
         End Try
     End Sub

@@ -174,7 +174,8 @@ static BOOL fill(const entry *e, INTERNET_CACHE_ENTRY_INFOA *info, DWORD *size)
 
 static void free_finder(finder *fd)
 {
-    free_entries(fd->entries, fd->count);
+    if (fd->entries)
+        free_entries(fd->entries, fd->count);
     free(fd->groups);
     free(fd);
 }
@@ -266,6 +267,18 @@ BOOL FindNextUrlCacheGroup(finder *fd, GROUPID *groupId, void *reserved)
     if (ended(fd))
         return 0;
     *groupId = fd->groups[fd->pos++];
+    return 1;
+}
+
+/* Ends an enumeration of entries or of groups. */
+BOOL FindCloseUrlCache(finder *fd)
+{
+    if (!fd) {
+        errno = ERROR_INVALID_HANDLE;
+        return 0;
+    }
+    free_finder(fd);
+    errno = 0;
     return 1;
 }
 

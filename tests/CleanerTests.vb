@@ -185,6 +185,7 @@ Public Class CleanerTests
 
         ' The bar was last set as the seventh option of twenty began: six done.
         Assert.Equal(New Point(6, 20), shown)
+        Assert.Equal("Cleaning Privacy cancelled!", Main.BIStatus.Text)
         Dim all As List(Of TreeListNode) = Options()
         For i As Integer = 0 To all.Count - 1
             Assert.Equal(i >= 7, TraceLeft(CStr(all(i).GetValue("Options"))))

@@ -33,7 +33,8 @@ Public Class HistoryTests
     Public Sub EachTabListsItsKindOfEntry()
         Assert.Equal({"http://a.example/page", "http://b.example/", "http://c.example/"}, Column(screen.livHistory, 0))
         Assert.Equal({"5", "40", "12"}, Column(screen.livHistory, 2))
-        Assert.Equal(#12/1/2026#, Date.Parse(screen.livHistory.Items(0).SubItems(1).Text).Date)
+        ' The cache keeps UTC; the list shows local time.
+        Assert.Equal(New Date(2026, 12, 1, 10, 0, 0, DateTimeKind.Utc).ToLocalTime(), Date.Parse(screen.livHistory.Items(0).SubItems(1).Text))
         Assert.Equal("Visited URLs Total: 3", Main.BIStatus.Text)
 
         screen.TabControl1.SelectedTabIndex = 1
