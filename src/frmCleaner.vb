@@ -128,7 +128,7 @@ Public Class frmCleaner
         Dim i As Short
         For i = 0 To node.Nodes.Count - 1
             node.Nodes.Item(i).SetValue("Result", "")
-            If node.Nodes.Item(i).GetValue("Checked") = 1 Then
+            If node.Nodes.Item(i).GetValue("Checked") = CheckState.Checked Then
                 checkedCounts += 1
             End If
             CheckedChildNodes(node.Nodes.Item(i))
@@ -142,13 +142,13 @@ Public Class frmCleaner
     Private Sub CleanChildNodes(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode)
         Dim i As Short
         For i = 0 To node.Nodes.Count - 1
-            If node.Nodes.Item(i).GetValue("Checked") = 1 Then
+            If node.Nodes.Item(i).GetValue("Checked") = CheckState.Checked Then
                 ObjfrmMain.BIStatus.Text = node.Nodes.Item(i).GetValue("Options")
                 ' Cleaning runs on the UI thread, so DoEvents is what repaints the status and tree
                 ' between steps.
                 System.Windows.Forms.Application.DoEvents()
                 ' A True return means the user pressed Cancel in the progress dialog.
-                If (objPD.UpdateProgress(iProgress, CType(checkedCounts, Decimal), node.Nodes.Item(i).GetValue("Options"))) Then
+                If (objPD.UpdateProgress(iProgress, checkedCounts, node.Nodes.Item(i).GetValue("Options"))) Then
                     objPD.Dispose()
                     ObjfrmMain.BIStatus.Text = "Cleaning Privacy cancelled!"
                     System.Windows.Forms.Application.DoEvents()
