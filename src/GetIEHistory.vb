@@ -50,19 +50,14 @@ Module GetIEHistory
         System.Windows.Forms.Application.DoEvents()
         ListViewName.BeginUpdate()
         Dim mCacheEntry As DeleteHistoryAPI.INTERNET_CACHE_ENTRY_INFOA
-        Dim hPtr As IntPtr
         Dim mFileUrl As String
-        Dim mFilePath As String
         Dim bContinue As Boolean = False
         Do
             mCacheEntry = CType(Marshal.PtrToStructure(buffer, GetType(DeleteHistoryAPI.INTERNET_CACHE_ENTRY_INFOA)), DeleteHistoryAPI.INTERNET_CACHE_ENTRY_INFOA)
             ' The next call overwrites ret, so it must start each time as the buffer's real
             ' capacity.
             ret = bufferInt
-            mFilePath = Marshal.PtrToStringAnsi(mCacheEntry.lpszSourceUrlName)
-            hPtr = IntPtr.Zero
-            If hPtr.Equals(mCacheEntry.lpszSourceUrlName) Then
-            Else
+            If Not IntPtr.Zero.Equals(mCacheEntry.lpszSourceUrlName) Then
                 Try
                     mFileUrl = Marshal.PtrToStringAnsi(mCacheEntry.lpszSourceUrlName)
                     ' VisitedURL takes precedence over Cookie, and Cookie over TempFiles, so one
@@ -124,8 +119,7 @@ Module GetIEHistory
             If Not (bContinue) And (ret > bufferInt) Then
                 bufferInt = ret
                 ' ReAllocHGlobal takes the new byte count as an IntPtr.
-                Dim tmpbuff As New IntPtr(bufferInt)
-                buffer = Marshal.ReAllocHGlobal(buffer, tmpbuff)
+                buffer = Marshal.ReAllocHGlobal(buffer, New IntPtr(bufferInt))
                 bContinue = DeleteHistoryAPI.FindNextUrlCacheEntry(hentry, buffer, ret)
             End If
         Loop
