@@ -64,7 +64,7 @@ Public Class frmHistory
 #End Region
 
 #Region "Delete the selected url cache"
-    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteSelected.Click
+    Private Sub btnDeleteSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteSelected.Click
         If MessageBox.Show("Are you sure to delete the selected entries?", "Confirm deleting", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             Try
                 If SelectTabName = "TIHistory" Then 'Visited URLs
@@ -226,7 +226,7 @@ Public Class frmHistory
 #Region "ListView column sort"
     Private Sub livHistory_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles livHistory.ColumnClick, livTemp.ColumnClick, livCookie.ColumnClick
         ' Dispatches on the control's designer Name, so a renamed list view no longer sorts.
-        Dim objLV As String = sender.Name.ToString
+        Dim objLV As String = sender.Name
         If objLV = "livHistory" Then
             sortListView(livHistory, e)
         ElseIf objLV = "livTemp" Then

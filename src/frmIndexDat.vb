@@ -11,13 +11,13 @@ Public Class frmIndexDat
         ' Clear first so a repeated Find does not list files twice.
         livIndexDat.Items.Clear()
         Dim strSenSitivePath, strDesktopPath As String
-        strDesktopPath = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop).ToString
+        strDesktopPath = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
         ' Two levels above the desktop, e.g. C:\Users\name\Desktop gives C:\Users, so every
         ' profile under it is scanned.
         strSenSitivePath = IO.Directory.GetParent(IO.Directory.GetParent(strDesktopPath).ToString()).ToString 'C:/user
         StartScanFile(strSenSitivePath, ObjfrmMain.BIStatus, livIndexDat)
 
-        strDesktopPath = System.Environment.GetFolderPath(Environment.SpecialFolder.History).ToString
+        strDesktopPath = System.Environment.GetFolderPath(Environment.SpecialFolder.History)
         ' Scan History on its own only when it is outside that folder, so its files are not listed
         ' twice.
         If InStr(strDesktopPath, strSenSitivePath) = 0 Then
@@ -70,7 +70,7 @@ Public Class frmIndexDat
     ''' ItemCheck fires before the check state changes, so CheckedItems.Count is still the old
     ''' count; adjust it by one to get the count after the click.
     ''' </summary>
-    Private Sub livScanReg_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles livIndexDat.ItemCheck
+    Private Sub livIndexDat_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles livIndexDat.ItemCheck
         If e.CurrentValue = CheckState.Checked Then
             proListView(livIndexDat.Items.Count, livIndexDat.CheckedItems.Count - 1)
         Else
